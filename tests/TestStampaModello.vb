@@ -10,6 +10,15 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
+    Public Sub J1_ErroreDellaStampaSegnalatoEProsegue()
+        Dim Stampa As New clsStampaModello
+        Using Rispondi(DialogResult.Yes)
+            Assert.True(Stampa.IniziaStampa(Modelli, "901", "Host=127.0.0.1;Port=1;Username=postgres", Azienda))
+        End Using
+        Assert.Contains("Gestione errore", Titoli)
+    End Sub
+
+    <Fact>
     Public Sub J2_AvvioStampaLaDichiarazione()
         Dim Cartella As String = CartellaNuova()
         Using Rispondi(DialogResult.No)
