@@ -16,6 +16,19 @@ Public Class TestStampaModello
             Assert.True(Stampa.IniziaStampa(Modelli, "901", "Host=127.0.0.1;Port=1;Username=postgres", Azienda))
         End Using
         Assert.Contains("Gestione errore", Titoli)
+
+        ' With TEMP missing no page can be saved: the print still ends.
+        Dim Temp As String = Environment.GetEnvironmentVariable("TEMP")
+        Environment.SetEnvironmentVariable("TEMP", Path.Combine(CartellaNuova(), "manca"))
+        Stampa = New clsStampaModello
+        Environment.SetEnvironmentVariable("TEMP", Temp)
+        Dim Lavoro As Task = Task.Run(Sub()
+                                          Using Rispondi(DialogResult.Yes)
+                                              Stampa.IniziaStampa(Modelli, "901", Connessione, Azienda)
+                                          End Using
+                                      End Sub)
+        Assert.True(Lavoro.Wait(60000))
+        Assert.Contains("Gestione errore", Titoli)
     End Sub
 
     <Fact>

@@ -256,6 +256,8 @@ Errore:
             Resume Next
         End If
         Cursor.Current = Cursors.Default
+        If Not Base Is Nothing AndAlso Base.State = ADODB.ObjectStateEnum.adStateOpen Then Base.Close()
+        Base = Nothing
 
 
         Return esito
@@ -364,6 +366,8 @@ Errore:
             Kill(NomeFile)
         End If
         FileP.SaveToFile(NomeFile, False)
+        ' A page that could not be saved is not listed, so nothing waits for it.
+        If File.Exists(NomeFile) = False Then Exit Sub
 
         ' The list item's text is the temp path. StampaDefinitivamente merges the items in the
         ' order they were added.

@@ -8,6 +8,11 @@ Public Enum LockTypeEnum
     adLockReadOnly = 1
 End Enum
 
+Public Enum ObjectStateEnum
+    adStateClosed = 0
+    adStateOpen = 1
+End Enum
+
 Public Class Connection
     Friend Connessione As Npgsql.NpgsqlConnection
 
@@ -19,6 +24,13 @@ Public Class Connection
     Public Sub Close()
         Connessione.Close()
     End Sub
+
+    Public ReadOnly Property State As ObjectStateEnum
+        Get
+            If Connessione IsNot Nothing AndAlso Connessione.State = System.Data.ConnectionState.Open Then Return ObjectStateEnum.adStateOpen
+            Return ObjectStateEnum.adStateClosed
+        End Get
+    End Property
 End Class
 
 ''' <summary>
