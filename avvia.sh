@@ -7,8 +7,8 @@ export MONO_IOMAP=all LANG=it_IT.UTF-8 TEMP=${TEMP:-/tmp/di2021}
 OUT=${DI2021_OUT:-$PWD/stampe}
 mkdir -p "$TEMP" "$OUT"
 rm -f "$OUT"/Dichiarazione*.pdf
-002_DllStampaModello/db/avvia-db.sh
-psql -h 127.0.0.1 -p "${DI2021_PGPORT:-55432}" -U postgres -q -f 002_DllStampaModello/db/esempio.sql
+DllStampaModello/db/avvia-db.sh
+psql -h 127.0.0.1 -p "${DI2021_PGPORT:-55432}" -U postgres -q -f DllStampaModello/db/esempio.sql
 dotnet build DI2021.slnx -nologo -v q
 B=bin/Debug/net48
 ARGOMENTI=("$B/DichiarazioniIntento2021.exe" "$PWD/$B/modelli" 1 "Host=127.0.0.1;Port=${DI2021_PGPORT:-55432};Username=postgres;Database=postgres" 001 Dichiarazione "$OUT")

@@ -12,6 +12,6 @@ if [ -n "$mancanti" ]; then
 fi
 export MONO_IOMAP=all LANG=it_IT.UTF-8 TEMP=${TEMP:-/tmp/di2021}
 mkdir -p "$TEMP"
-002_DllStampaModello/db/avvia-db.sh
+DllStampaModello/db/avvia-db.sh
 dotnet build DI2021.slnx -nologo -v q
 xvfb-run -a timeout 1200 dotnet test DI2021.slnx --no-build -nologo
