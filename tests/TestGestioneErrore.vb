@@ -1,6 +1,6 @@
 Public Class TestGestioneErrore
     <Fact>
-    Public Sub J1_ErroreSegnalatoEProsegue()
+    Public Sub ErroreSegnalatoEProsegue()
         Using Rispondi(DialogResult.Yes)
             Assert.Equal("Y", GestioneERRORE(5, "Argomento non valido", "Test"))
         End Using
@@ -8,7 +8,7 @@ Public Class TestGestioneErrore
     End Sub
 
     <Fact>
-    Public Sub J1_ServerDatiNonInLineaNonSegnalato()
+    Public Sub ServerDatiNonInLineaNonSegnalato()
         Using Rispondi(DialogResult.OK)
             Assert.Equal("N", GestioneERRORE(-2147467259, "Connessione persa", "Test"))
         End Using

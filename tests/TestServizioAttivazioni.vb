@@ -40,17 +40,17 @@ Public Class TestServizioAttivazioni
     End Function
 
     <Fact>
-    Public Sub J7_VerificaLicenzaRifiutata()
+    Public Sub VerificaLicenzaRifiutata()
         Assert.Equal("N", Servizio.VerificaLicenza("CHIAVE-DI-PROVA", "Cliente OEM", "2026-12-15 10:00:00"))
     End Sub
 
     <Fact>
-    Public Sub J8_VerificaLicenzaAsyncRifiutata()
+    Public Sub VerificaLicenzaAsyncRifiutata()
         Assert.Equal("N", Completata(Sub() Servizio.VerificaLicenzaAsync("CHIAVE-DI-PROVA", "Cliente OEM", "2026-12-15 10:00:00")).Result)
     End Sub
 
     <Fact>
-    Public Sub J8_AnnullataRiportaCancelled()
+    Public Sub AnnullataRiportaCancelled()
         Dim Stato As New Object
         Dim e As VerificaLicenzaCompletedEventArgs = Completata(Sub()
                                                                     Servizio.VerificaLicenzaAsync("CHIAVE-DI-PROVA", "Cliente OEM", "2026-12-15 10:00:00", Stato)
@@ -61,7 +61,7 @@ Public Class TestServizioAttivazioni
     End Sub
 
     <Fact>
-    Public Sub J7_J8_SenzaServerErrore()
+    Public Sub SenzaServerErrore()
         Servizio.Url = "http://127.0.0.1:1/"
         Assert.Throws(Of Net.WebException)(Function() Servizio.VerificaLicenza("CHIAVE-DI-PROVA", "Cliente OEM", "2026-12-15 10:00:00"))
         Dim e As VerificaLicenzaCompletedEventArgs = Completata(Sub() Servizio.VerificaLicenzaAsync("CHIAVE-DI-PROVA", "Cliente OEM", "2026-12-15 10:00:00"))

@@ -10,7 +10,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J1_ErroreDellaStampaSegnalatoEProsegue()
+    Public Sub ErroreDellaStampaSegnalatoEProsegue()
         Dim Stampa As New clsStampaModello
         Using Rispondi(DialogResult.Yes)
             Assert.True(Stampa.IniziaStampa(Modelli, "901", "Host=127.0.0.1;Port=1;Username=postgres", Azienda))
@@ -32,7 +32,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J2_AvvioStampaLaDichiarazione()
+    Public Sub AvvioStampaLaDichiarazione()
         Dim Cartella As String = CartellaNuova()
         Using Rispondi(DialogResult.No)
             basAvvio.Main({Modelli, "901", Connessione, Azienda, "Avvio", Cartella})
@@ -43,7 +43,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J3_FormAttesaApertaPoiChiusa()
+    Public Sub FormAttesaApertaPoiChiusa()
         Dim Stampa As New clsStampaModello
         Stampa.ApriFormAttesa()
         Assert.True(Application.OpenForms.OfType(Of frmProgresso).Single().Visible)
@@ -52,7 +52,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J4_PagineDalDatabase()
+    Public Sub PagineDalDatabase()
         Dim Cartella As String = CartellaNuova()
         Dim Stampa As New clsStampaModello
         Assert.True(Stampa.IniziaStampa(Modelli, "901", Connessione, Azienda))
@@ -72,7 +72,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J4_ModelloMancanteNessunaPagina()
+    Public Sub ModelloMancanteNessunaPagina()
         Dim Incompleta As String = CartellaNuova()
         File.Copy(Path.Combine(Modelli, "1.pdf"), Path.Combine(Incompleta, "1.pdf"))
         File.Copy(Path.Combine(Modelli, "2.pdf"), Path.Combine(Incompleta, "2.pdf"))
@@ -86,7 +86,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J5_ModalitaProva()
+    Public Sub ModalitaProva()
         Dim Soluzione As String = Path.Combine(Application.StartupPath, "DichiarazioniIntento2021.sln")
         Dim Cartella As String = CartellaNuova()
         File.WriteAllText(Soluzione, "")
@@ -106,7 +106,7 @@ Public Class TestStampaModello
     End Sub
 
     <Fact>
-    Public Sub J6_FileEsistenteDiventaCopia()
+    Public Sub FileEsistenteDiventaCopia()
         Dim Cartella As String = CartellaNuova()
         File.WriteAllText(Path.Combine(Cartella, "Doppio.pdf"), "")
         File.WriteAllText(Path.Combine(Cartella, "Doppio- Copia(1).pdf"), "")
