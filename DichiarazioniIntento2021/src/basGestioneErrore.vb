@@ -15,7 +15,7 @@ Module basGestioneErrore
 
             Dim oGE As New ZallaFenGestioneErrore.clsZallaFenGestioneErrore
 
-            pRis = oGE.GestioneErroreRest_Y_N("Programma: DI2021 " & vbCr & "Rel." & ": " & GetSetting("DI2021", "Costanti", "Rel", "1.0.0") & vbCr & "Gestione" & "Errore: " & Dadove & vbCr & "Errore: " & Numero & ", " & Descrizione & "")
+            pRis = oGE.GestioneErroreRest_Y_N("Programma: DI2021 " & vbCr & "Rel.: " & GetSetting("DI2021", "Costanti", "Rel", "1.0.0") & vbCr & "GestioneErrore: " & Dadove & vbCr & "Errore: " & Numero & ", " & Descrizione)
 
             Select Case pRis
                 Case "N"
