@@ -271,14 +271,14 @@ Errore:
         Dim DirectorySorgente As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         Dim I As Integer = 1
 
-        Dim nomeExcel As String = ""
-        Dim NomeExcel_Path As String
+        Dim nomePdf As String = ""
+        Dim NomePdf_Path As String
         Dim NomeFileOriginale As String = NomeFile
         ' With no name, the file is "Modello_DI_2021.pdf" on the desktop. A given name gets ".pdf"
         ' appended, so pass it without an extension. It goes to CartellaDestinazioneSingoliFile
         ' when that is set, otherwise to the desktop.
         If Len(NomeFile) = 0 Then
-            NomeFile = DirectorySorgente & "\" & "Modello_DI_2021.pdf"
+            NomeFile = DirectorySorgente & "\Modello_DI_2021.pdf"
         Else
             If CartellaDestinazioneSingoliFile = "" Then
                 NomeFile = DirectorySorgente & "\" & NomeFile & ".pdf"
@@ -291,10 +291,10 @@ Errore:
         ' until a free name is found. Each try is built from the original name, so suffixes never
         ' pile up.
         Do Until File.Exists(NomeFile) = False
-            nomeExcel = Path.GetFileName(NomeFileOriginale)
-            nomeExcel = Replace(nomeExcel, ".pdf", "")
-            NomeExcel_Path = Path.GetDirectoryName(NomeFileOriginale) & "\"
-            NomeFile = NomeExcel_Path & nomeExcel & "- Copia" & "(" & I & ")" & ".pdf"
+            nomePdf = Path.GetFileName(NomeFileOriginale)
+            nomePdf = Replace(nomePdf, ".pdf", "")
+            NomePdf_Path = Path.GetDirectoryName(NomeFileOriginale) & "\"
+            NomeFile = NomePdf_Path & nomePdf & "- Copia(" & I & ").pdf"
             I = I + 1
         Loop
 
@@ -355,7 +355,6 @@ Errore:
         NomeFile = Replace(NomeFile, "/", "")
         NomeFile = Replace(NomeFile, "\", "")
         NomeFile = Replace(NomeFile, ":", "")
-        NomeFile = Replace(NomeFile, ".", "")
         NomeFile = Replace(NomeFile, ".", "")
         NomeFile = Replace(NomeFile, " ", "")
         NomeFile = Trim(NomeFile) & "PDF00.pdf"
